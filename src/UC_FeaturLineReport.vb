@@ -40,6 +40,7 @@ Public Class UC_FeaturLineReport
     ''' </summary>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles BTN_CreateReport.Click
 
+        Dim objWriter As System.IO.StreamWriter = Nothing
         Try
             If TXT_ReportName.Text = "" Then
                 MsgBox("Filename for the report is Required !", MsgBoxStyle.Critical)
@@ -47,7 +48,7 @@ Public Class UC_FeaturLineReport
             End If
 
             ' The file is created or overwritten here, before any feature line is read.
-            Dim objWriter As New System.IO.StreamWriter(TXT_ReportName.Text)
+            objWriter = New System.IO.StreamWriter(TXT_ReportName.Text)
 
             If GetBaseObjects() Then
 
@@ -70,8 +71,7 @@ Public Class UC_FeaturLineReport
                             ' 1 the site name, so this lookup relies on neither name containing a
                             ' comma.
                             FLSite = strFL.Split(",")
-                            ' If no site name matches, site is left holding the last site in the
-                            ' collection.
+                            ' If no site name matches, site is Nothing.
                             For Each siteId As ObjectId In SiteIds
                                 site = TryCast(tr.GetObject(siteId, OpenMode.ForRead), Site)
                                 'name always return nothing, must iterate site to get name string
@@ -79,17 +79,20 @@ Public Class UC_FeaturLineReport
                                     Exit For
                                 End If
                             Next
-                            Dim siteFeatureLineIds As ObjectIdCollection = site.GetFeatureLineIds()
+                            If site IsNot Nothing AndAlso site.Name <> FLSite(1) Then site = Nothing
+                            Dim siteFeatureLineIds As ObjectIdCollection = site?.GetFeatureLineIds()
 
+                            ' If no name matches, mainFL is Nothing and nothing is written for
+                            ' the item.
+                            mainFL = Nothing
                             If Not site Is Nothing Then
-                                ' If no name matches, mainFL keeps the last feature line read, and
-                                ' it also carries over from the previous checked item.
                                 For Each siteFLId As ObjectId In siteFeatureLineIds
                                     mainFL = TryCast(tr.GetObject(siteFLId, OpenMode.ForRead), FeatureLine)
                                     If mainFL.Name = FLSite(0) Then
                                         Exit For
                                     End If
                                 Next
+                                If mainFL IsNot Nothing AndAlso mainFL.Name <> FLSite(0) Then mainFL = Nothing
                             End If
 
                             If Not mainFL Is Nothing Then
@@ -153,11 +156,10 @@ Public Class UC_FeaturLineReport
                         objWriter.WriteLine()
                     Next
 
-                    objWriter.Close()
-
                 End Using
                 Lock.Dispose()
             End If
+            objWriter.Close()
 
             If System.IO.File.Exists(TXT_ReportName.Text) Then
                 ' The report opens with whatever program Windows associates with its extension.
@@ -166,6 +168,9 @@ Public Class UC_FeaturLineReport
 
         Catch ex As Exception
             MsgBox(ex.Message)
+        Finally
+            ' Closing twice does no harm; this closes the file when the report stopped early.
+            If objWriter IsNot Nothing Then objWriter.Close()
         End Try
     End Sub
 
@@ -248,12 +253,13 @@ Public Class UC_FeaturLineReport
 
             Dim ed As Editor = AcadDoc.Editor
 
+            Dim Lock As DocumentLock = Nothing
             Try
                 ' The selection is not filtered. Anything that is not a feature line is dropped by
                 ' the TryCast below.
                 Dim PromptRes As PromptSelectionResult = AcadDoc.Editor.GetSelection()
 
-                Dim Lock As DocumentLock = AcadDoc.LockDocument()
+                Lock = AcadDoc.LockDocument()
                 Using tr As Transaction = Core.Application.DocumentManager.MdiActiveDocument.TransactionManager.StartTransaction
 
                     If PromptRes.Status = PromptStatus.OK Then
@@ -312,7 +318,8 @@ Public Class UC_FeaturLineReport
                 Lock.Dispose()
 
             Catch ex As Exception
-
+                If Lock IsNot Nothing Then Lock.Dispose()
+                MsgBox(ex.Message)
             End Try
         End If
 

@@ -132,14 +132,37 @@ South
     Public Sub CreateReportWritesTheCheckedFeatureLinesVertices()
         Dim report = IO.Path.GetTempFileName()
         ChooseSite("South")
-        Pick("Curb", "Swale")
+        ' Loose belongs to no site, so nothing but its blank line is written for it.
+        Pick("Curb", "Swale", "Loose")
         Find(Of TextBox)("TXT_ReportName").Text = report
         ' Under Mono, opening the written file afterwards fails.
         Assert.Equal({"Access denied"}, ClickReadingMessages("BTN_CreateReport"))
         Assert.Equal({"",
                       "Curb", "X, Y, Z", "", "1234.568,2000.123,101.5", "1250,2010.988,102", "",
-                      "Swale", "X, Y, Z", "", "12.346,7.5, 0.000", "20,8, 0.000", ""},
+                      "Swale", "X, Y, Z", "", "12.346,7.5, 0.000", "20,8, 0.000", "", ""},
                      IO.File.ReadAllLines(report))
+    End Sub
+
+    <Fact>
+    Public Sub CreateReportWritesNothingForAFeatureLineNoLongerInItsSite()
+        ChooseSite("North")
+        Find(Of Button)("BTN_SelectAll").PerformClick()
+        Dim other = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(other, "North" & vbLf & "Edge: 1,2")
+        Host.Open(other)
+        Dim report = IO.Path.GetTempFileName()
+        Find(Of TextBox)("TXT_ReportName").Text = report
+        ClickReadingMessages("BTN_CreateReport")
+        Assert.Equal({"", ""}, IO.File.ReadAllLines(report))
+    End Sub
+
+    <Fact>
+    Public Sub CreateReportWithNoDrawingOpenClosesTheFile()
+        Dim report = IO.Path.GetTempFileName()
+        Find(Of TextBox)("TXT_ReportName").Text = report
+        Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument = Nothing
+        ClickReadingMessages("BTN_CreateReport")
+        IO.File.Open(report, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Close()
     End Sub
 
     <Fact>
