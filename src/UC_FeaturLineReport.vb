@@ -38,7 +38,7 @@ Public Class UC_FeaturLineReport
     ''' <summary>
     ''' Writes name, header and vertex rows for each checked list item, then opens the file.
     ''' </summary>
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles BTN_CreateReport.Click
+    Private Sub BTN_CreateReport_Click(sender As Object, e As EventArgs) Handles BTN_CreateReport.Click
 
         Dim objWriter As System.IO.StreamWriter = Nothing
         Try
