@@ -251,8 +251,6 @@ Public Class UC_FeaturLineReport
         If GetBaseObjects() Then
             LSV_FL.CheckBoxes = True
 
-            Dim ed As Editor = AcadDoc.Editor
-
             Dim Lock As DocumentLock = Nothing
             Try
                 ' The selection is not filtered. Anything that is not a feature line is dropped by
