@@ -287,14 +287,14 @@ Public Class UC_FeaturLineReport
                                         Next
 
                                     Next
-                                    Dim tempstring As String
-                                    tempstring = selectedFeatureLine.Name & "," & sitename
+                                    Dim itemText As String
+                                    itemText = selectedFeatureLine.Name & "," & sitename
                                     Dim match As Boolean = False
 
                                     ' A feature line that is already listed is checked instead of
                                     ' being added again.
                                     For Each item As ListViewItem In LSV_FL.Items
-                                        If item.Text = tempstring Then
+                                        If item.Text = itemText Then
                                             item.Checked = True
                                             match = True
                                             Exit For
